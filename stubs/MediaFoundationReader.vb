@@ -12,12 +12,13 @@ Namespace Global.NAudio.Wave
 
         Public Sub New(file As String)
             ' 24-bit output stays plain PCM, which WaveChannel32 takes.
-            Dim psi As New ProcessStartInfo("flac", "-d -s -f --force-legacy-wave-format -o """ & wavPath & """ """ & file & """") With {.UseShellExecute = False}
+            Dim psi As New ProcessStartInfo("flac", "-d -s -f --force-legacy-wave-format -o """ & wavPath & """ """ & file & """") With {.UseShellExecute = False, .RedirectStandardError = True}
             Using p As Process = Process.Start(psi)
+                Dim errors As String = p.StandardError.ReadToEnd()
                 p.WaitForExit()
                 If p.ExitCode <> 0 Then
                     IO.File.Delete(wavPath)
-                    Throw New InvalidDataException("flac could not decode " & file)
+                    Throw New InvalidDataException(errors)
                 End If
             End Using
             wav = New WaveFileReader(wavPath)

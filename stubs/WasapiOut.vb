@@ -63,7 +63,7 @@ Namespace Global.NAudio.Wave
         ' Reads chunkMs of the stream every chunkMs, as a device would, while playing.
         Private Sub Consume()
             Dim fmt As WaveFormat = source.WaveFormat
-            Dim size As Integer = fmt.AverageBytesPerSecond \ 1000 * chunkMs
+            Dim size As Integer = fmt.AverageBytesPerSecond * chunkMs \ 1000
             size -= size Mod fmt.BlockAlign
             Dim buffer(size - 1) As Byte
             Dim clock As Stopwatch = Stopwatch.StartNew()

@@ -1,0 +1,23 @@
+Imports NAudio.Wave
+
+''' <summary>Test music: FLAC files of silence, encoded by Debian's flac program.</summary>
+Friend Module Media
+    Friend ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "lf_music")
+
+    Function MakeFlac(name As String, Optional channels As Integer = 2, Optional ms As Integer = 1000, Optional bits As Integer = 16,
+                      Optional rate As Integer = 44100, Optional tags() As String = Nothing) As String
+        Dim flac As String = Path.Combine(Folder, name)
+        Directory.CreateDirectory(Path.GetDirectoryName(flac))
+        Dim wav As String = flac & ".wav"
+        Using w As New WaveFileWriter(wav, New WaveFormat(rate, bits, channels))
+            Dim data(CInt(CLng(rate) * ms \ 1000) * channels * bits \ 8 - 1) As Byte
+            w.Write(data, 0, data.Length)
+        End Using
+        Dim args As String = String.Join(" ", If(tags, {}).Select(Function(t) "-T """ & t & """"))
+        Using p = Process.Start(New ProcessStartInfo("flac", "-s -f " & args & " -o """ & flac & """ """ & wav & """") With {.UseShellExecute = False})
+            p.WaitForExit()
+        End Using
+        File.Delete(wav)
+        Return flac
+    End Function
+End Module
