@@ -60,8 +60,9 @@ Public Class F_fldsel
 
             Try
                 ' FullPath joins node texts with "\", so a drive root "C:\" gives "C:\\Music"; the
-                ' label collapses ":\\" back to ":\". Share paths come out as "\\PC\share\sub".
-                For Each folder As String In IO.Directory.GetDirectories(e.Node.FullPath)
+                ' label collapses ":\\" back to ":\". The root "/" gives "/\music", which is folded to
+                ' "/music" here and in the label. Share paths come out as "\\PC\share\sub".
+                For Each folder As String In IO.Directory.GetDirectories(Replace(e.Node.FullPath, "/\", "/"))
                     If IO.Path.GetFileName(folder).Substring(0, 1) <> "$" Then
                         e.Node.Nodes.Add(IO.Path.GetFileName(folder))
                     End If
@@ -71,7 +72,7 @@ Public Class F_fldsel
             End Try
 
             'フルパスを表示して確認できるようにする
-            L_foldernm.Text = Replace(e.Node.FullPath, ":\\", ":\")
+            L_foldernm.Text = Replace(Replace(e.Node.FullPath, ":\\", ":\"), "/\", "/")
         End If
     End Sub
 
