@@ -28,6 +28,8 @@ Public Class F_plists
                 ' InStrRev is 1-based, so Substring starts just past the last "\": "D:\Music\Jazz"
                 ' gives 9 and the name "Jazz".
                 DataSet1.Tables(0).Rows.Add(DGV_pls.RowCount + 1, fld.Substring(InStrRev(fld, "\")), fld)
+                ' The first row added to an empty list becomes the current one, for B_select and B_reload.
+                If DGV_pls.CurrentCell Is Nothing Then DGV_pls.CurrentCell = DGV_pls.Item(1, 0)
                 Me.Cursor = Cursors.Default
                 F_main.msgform("プレイリストを追加しました。", 0, 150)
             Else

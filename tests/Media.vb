@@ -20,4 +20,9 @@ Friend Module Media
         File.Delete(wav)
         Return flac
     End Function
+
+    ''' <summary>Writes the user's caption file beside the program, in Shift_JIS.</summary>
+    Sub WriteTelop(ParamArray records() As String)
+        File.WriteAllText(Path.Combine(Application.StartupPath, "telop.csv"), "アルバム,＃,タイトル,テロップ" & vbCrLf & String.Join(vbCrLf, records) & vbCrLf, Text.Encoding.GetEncoding("Shift_JIS"))
+    End Sub
 End Module

@@ -6,7 +6,7 @@ Public Class PlayerTests
     <Fact>
     Sub MainWindowLoads()
         Run(Sub()
-                Dim main = ListenFLAC.My.MyProject.Forms.F_main
+                Dim main = Forms.F_main
                 main.Show()
                 Application.DoEvents()
                 Assert.True(main.Visible)
@@ -24,7 +24,7 @@ Public Class PlayerTests
                 Assert.Equal(96000, M_wasapi.s_rate)
                 Assert.Equal(24, M_wasapi.b_rate)
                 ' As set_telop does after M_open, so that Timer1 can move the track bar.
-                ListenFLAC.My.MyProject.Forms.F_main.TRKB_music.Maximum = M_wasapi.filelength
+                Forms.F_main.TRKB_music.Maximum = M_wasapi.filelength
                 Dim clock = Stopwatch.StartNew()
                 M_wasapi.M_play(0)
                 M_wasapi.wait_play()

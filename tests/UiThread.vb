@@ -13,6 +13,13 @@ Friend Module UiThread
     Private poll As Windows.Forms.Timer
     Friend ReadOnly Messages As New List(Of String)
 
+    ''' <summary>The program's default form instances, those of the UI thread.</summary>
+    Friend ReadOnly Property Forms As ListenFLAC.My.MyProject.MyForms
+        Get
+            Return ListenFLAC.My.MyProject.Forms
+        End Get
+    End Property
+
     Sub New()
         Dim t As New Thread(Sub()
                                 poll = New Windows.Forms.Timer With {.Interval = 30}
@@ -49,8 +56,8 @@ Friend Module UiThread
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             f.Dispose()
         Next
-        ListenFLAC.My.MyProject.Forms.F_main = Nothing
-        ListenFLAC.My.MyProject.Forms.F_plists = Nothing
+        Forms.F_main = Nothing
+        Forms.F_plists = Nothing
         For Each f In Directory.GetFiles(Application.StartupPath).Where(Function(p) p.EndsWith(".csv") OrElse p.EndsWith("pls.xml") OrElse p.EndsWith("sts.dt"))
             File.Delete(f)
         Next
@@ -80,6 +87,24 @@ Friend Module UiThread
                    Ok(f)
                End Sub
     End Function
+
+    ''' <summary>In the folder dialog, opens the tree from the root "/" down to path, then OK.</summary>
+    Function PickFolder(path As String) As Action(Of Form)
+        Return Sub(f)
+                   Dim d = CType(f, ListenFLAC.F_fldsel)
+                   Dim node As TreeNode = d.TRV_folder.Nodes(0)
+                   For Each part In path.Split("/"c).Skip(1)
+                       node = node.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = part)
+                       d.TRV_folder.SelectedNode = node
+                   Next
+                   d.B_ok.PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>Raises a control's event as the user's input does, through its protected On method.</summary>
+    Sub Raise(control As Control, onMethod As String, e As EventArgs)
+        control.GetType().GetMethod(onMethod, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(control, {e})
+    End Sub
 
     Private Sub Answer(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
