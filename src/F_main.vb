@@ -238,7 +238,8 @@ Public Class F_main
             Item9.Visible = True
             clipb_flg = 0
             Dim data As IDataObject
-            data = Clipboard.GetDataObject()
+            ' An empty clipboard can give Nothing (under Mono); it is taken as an empty data object.
+            data = If(Clipboard.GetDataObject(), New DataObject)
             ' Paste is enabled for clipboard text that contains ".jpg" or ".png" anywhere (flag 1)
             ' or for a bitmap (flag 2). When both are present, the bitmap wins. Pasting is offered
             ' only while stopped.
@@ -296,11 +297,12 @@ Public Class F_main
         If Not dirs.Substring(dirs.Length - 1, 1) = "\" Then dirs = dirs & "\"
         ' _lf_aa.jpg in the track's folder is used first, then Folder.jpg. The Hidden attribute is
         ' passed so that a hidden Folder.jpg is also found.
+        ' GDI+ is given the full path, in which the backslashes are folded where "/" separates.
         If Dir(dirs & aafn) <> "" Then
-            PB_art.Image = Image.FromFile(dirs & "\" & "_lf_aa.jpg")
+            PB_art.Image = Image.FromFile(Path.GetFullPath(dirs & "\" & "_lf_aa.jpg"))
         Else
             If Dir(dirs & "\Folder.jpg", FileAttribute.Hidden) <> "" Then
-                PB_art.Image = Image.FromFile(dirs & "\" & "Folder.jpg")
+                PB_art.Image = Image.FromFile(Path.GetFullPath(dirs & "\" & "Folder.jpg"))
             Else
                 PB_art.Image = Nothing
             End If
@@ -529,7 +531,7 @@ Public Class F_main
             Else
                 Exit Sub
             End If
-            PB_art.Image = Image.FromFile(dirs)
+            PB_art.Image = Image.FromFile(Path.GetFullPath(dirs))
             Clipboard.Clear()
         Catch ex As Exception
             Call msgform("アルバムアートの取得、貼り付けに失敗しました。(Item9)", 0, 150)
@@ -957,7 +959,7 @@ Public Class F_main
         End If
         If PB_art.Image IsNot Nothing Then PB_art.Image.Dispose()
         M_resize.resize(txt, dirs)
-        PB_art.Image = Image.FromFile(dirs)
+        PB_art.Image = Image.FromFile(Path.GetFullPath(dirs))
     End Sub
 
     Private Sub PB_art_DragEnter(sender As Object, e As DragEventArgs) Handles PB_art.DragEnter
@@ -982,7 +984,7 @@ Public Class F_main
         End If
         If PB_art.Image IsNot Nothing Then PB_art.Image.Dispose()
         M_resize.resize(txt, dirs)
-        PB_art.Image = Image.FromFile(dirs)
+        PB_art.Image = Image.FromFile(Path.GetFullPath(dirs))
     End Sub
 
     Private Sub DGV_plist_RowEnter(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_plist.RowEnter

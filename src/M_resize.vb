@@ -16,7 +16,7 @@ Module M_resize
             g.InterpolationMode = Drawing2D.InterpolationMode.Default
             'Imageオブジェクトに描画する
             g.DrawImage(img, 0, 0, ow, oh)
-            canvas.Save(artpath, System.Drawing.Imaging.ImageFormat.Jpeg)
+            canvas.Save(IO.Path.GetFullPath(artpath), System.Drawing.Imaging.ImageFormat.Jpeg)
         Catch ex As Exception
             ' Any download, decode or save failure only shows a message; no exception reaches the
             ' caller.
@@ -36,7 +36,7 @@ Module M_resize
             g.InterpolationMode = Drawing2D.InterpolationMode.Default
             'Imageオブジェクトに描画する
             g.DrawImage(img, 0, 0, ow, oh)
-            canvas.Save(artpath, System.Drawing.Imaging.ImageFormat.Jpeg)
+            canvas.Save(IO.Path.GetFullPath(artpath), System.Drawing.Imaging.ImageFormat.Jpeg)
         Catch ex As Exception
             F_main.msgform("アルバムアートの取得、保存に失敗しました。(resizei)", 0, 150)
         End Try
