@@ -238,8 +238,7 @@ Public Class F_main
             Item9.Visible = True
             clipb_flg = 0
             Dim data As IDataObject
-            ' An empty clipboard can give Nothing (under Mono); it is taken as an empty data object.
-            data = If(Clipboard.GetDataObject(), New DataObject)
+            data = Clipboard.GetDataObject()
             ' Paste is enabled for clipboard text that contains ".jpg" or ".png" anywhere (flag 1)
             ' or for a bitmap (flag 2). When both are present, the bitmap wins. Pasting is offered
             ' only while stopped.
@@ -260,6 +259,8 @@ Public Class F_main
         Else
             Item9.Visible = False
         End If
+        ' Mono's grid does not open a column's menu by itself, so the clicked column's menu opens here.
+        If e.Button = MouseButtons.Right And DGV_plist.Columns(e.ColumnIndex).ContextMenuStrip IsNot Nothing Then DGV_plist.Columns(e.ColumnIndex).ContextMenuStrip.Show(Cursor.Position)
     End Sub
 
     ''' <summary>
