@@ -13,9 +13,9 @@ Friend NotInheritable Class Clipboard
         Return data
     End Function
 
-    ' xclip stays behind to hold the empty text, so its output is not waited for.
+    ' xclip stays behind to hold the empty text, on pipes of its own that are not read.
     Friend Shared Sub Clear()
-        Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -i /dev/null") With {.UseShellExecute = False}).WaitForExit()
+        Process.Start(New ProcessStartInfo("xclip", "-selection clipboard -i /dev/null") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}).WaitForExit()
     End Sub
 
     ' Runs xclip on the clipboard selection and gives what it writes.

@@ -25,4 +25,17 @@ Friend Module Media
     Sub WriteTelop(ParamArray records() As String)
         File.WriteAllText(Path.Combine(Application.StartupPath, "telop.csv"), "アルバム,＃,タイトル,テロップ" & vbCrLf & String.Join(vbCrLf, records) & vbCrLf, Text.Encoding.GetEncoding("Shift_JIS"))
     End Sub
+
+    ''' <summary>
+    ''' Opens the main window and, through the playlist dialog, adds the folder as playlist 1
+    ''' without captions and selects it.
+    ''' </summary>
+    Sub LoadPlaylist(music As String)
+        Forms.F_main.Show()
+        Forms.F_plists.Show()
+        Reply(Choose(0), PickFolder(music), Ok)
+        Forms.F_plists.B_add.PerformClick()
+        Forms.F_plists.B_select.PerformClick()
+        Forms.F_plists.B_exit.PerformClick()
+    End Sub
 End Module
