@@ -17,8 +17,12 @@ Public Class ArtTests
         Return Forms.F_main.DGV_plist.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(3).Value.ToString = title).Index
     End Function
 
-    ''' <summary>Serves each file of the folder once per request on 127.0.0.1, until disposed.</summary>
-    Private Shared Function Serve(dir As String) As HttpListener
+    ''' <summary>Serves a.jpg (800×600) and b.png (640×480) on 127.0.0.1, until disposed.</summary>
+    Private Shared Function Serve() As HttpListener
+        Dim dir = Folder & "/www"
+        Directory.CreateDirectory(dir)
+        Call New Bitmap(800, 600).Save(dir & "/a.jpg", Imaging.ImageFormat.Jpeg)
+        Call New Bitmap(640, 480).Save(dir & "/b.png", Imaging.ImageFormat.Png)
         Dim web As New HttpListener
         web.Prefixes.Add("http://127.0.0.1:8731/")
         web.Start()
@@ -65,12 +69,7 @@ Public Class ArtTests
         MakeFlac("info/both/hires.flac", bits:=24, rate:=96000, ms:=3000, tags:={"ALBUM=Both", "TITLE=Hi", "ARTIST=X"})
         Run(Sub()
                 WriteTelop("Both,,Hi,caption")
-                Forms.F_main.Show()
-                Forms.F_plists.Show()
-                Reply(Choose(2), PickFolder(music), Ok)
-                Forms.F_plists.B_add.PerformClick()
-                Forms.F_plists.B_select.PerformClick()
-                Forms.F_plists.B_exit.PerformClick()
+                LoadPlaylist(music, 2)
                 Dim main = Forms.F_main
                 main.B_info.PerformClick()
                 Assert.True(main.PB_art.Visible)
@@ -101,11 +100,7 @@ Public Class ArtTests
     <Fact>
     Sub PastesArtFromUrlAndBitmap()
         Dim music = ArtLibrary("paste")
-        Dim www = Folder & "/www"
-        Directory.CreateDirectory(www)
-        Call New Bitmap(800, 600).Save(www & "/a.jpg", Imaging.ImageFormat.Jpeg)
-        Call New Bitmap(640, 480).Save(www & "/b.png", Imaging.ImageFormat.Png)
-        Using web = Serve(www)
+        Using web = Serve()
             Run(Sub()
                     LoadPlaylist(music)
                     Dim main = Forms.F_main
@@ -121,8 +116,8 @@ Public Class ArtTests
                     PasteArt(RowOf("C"))
                     Assert.Equal("アルバムアートを差し替えますか？", Messages.Last())
                     Assert.Equal(before, File.ReadAllBytes(art))
-                    Call New Bitmap(50, 50).Save(www & "/c.png", Imaging.ImageFormat.Png)
-                    SetClipboard(www & "/c.png", "image/png")
+                    Call New Bitmap(50, 50).Save(music & "/c.png", Imaging.ImageFormat.Png)
+                    SetClipboard(music & "/c.png", "image/png")
                     Reply(Ok)
                     PasteArt(RowOf("B"))
                     Assert.Equal(New Size(400, 400), Image.FromFile(music & "/folder/_lf_aa.jpg").Size)
@@ -133,17 +128,14 @@ Public Class ArtTests
     <Fact>
     Sub DroppedUrlBecomesArt()
         Dim music = ArtLibrary("drop")
-        Dim www = Folder & "/www2"
-        Directory.CreateDirectory(www)
-        Call New Bitmap(300, 200).Save(www & "/d.jpg", Imaging.ImageFormat.Jpeg)
-        Using web = Serve(www)
+        Using web = Serve()
             Run(Sub()
                     LoadPlaylist(music)
                     Dim main = Forms.F_main
                     Dim grid = main.DGV_plist
                     Dim cell = grid.GetCellDisplayRectangle(3, RowOf("C"), False)
                     Dim p = grid.PointToScreen(New Point(cell.X + 5, cell.Y + 5))
-                    Dim drop = New DragEventArgs(New DataObject("http://127.0.0.1:8731/d.jpg"), 0, p.X, p.Y, DragDropEffects.Copy, DragDropEffects.None)
+                    Dim drop = New DragEventArgs(New DataObject("http://127.0.0.1:8731/a.jpg"), 0, p.X, p.Y, DragDropEffects.Copy, DragDropEffects.None)
                     Raise(grid, "OnDragEnter", drop)
                     Assert.Equal(DragDropEffects.Copy, drop.Effect)
                     Raise(grid, "OnDragDrop", drop)
@@ -152,7 +144,7 @@ Public Class ArtTests
                     ' On the art box, in the info view, for the current track.
                     main.B_info.PerformClick()
                     grid.CurrentCell = grid.Item(3, RowOf("B"))
-                    drop = New DragEventArgs(New DataObject("http://127.0.0.1:8731/d.jpg"), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+                    drop = New DragEventArgs(New DataObject("http://127.0.0.1:8731/a.jpg"), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
                     Raise(main.PB_art, "OnDragEnter", drop)
                     Assert.Equal(DragDropEffects.Copy, drop.Effect)
                     Raise(main.PB_art, "OnDragDrop", drop)

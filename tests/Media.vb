@@ -28,12 +28,12 @@ Friend Module Media
 
     ''' <summary>
     ''' Opens the main window and, through the playlist dialog, adds the folder as playlist 1
-    ''' without captions and selects it.
+    ''' with the caption order chosen (0: none) and selects it.
     ''' </summary>
-    Sub LoadPlaylist(music As String)
+    Sub LoadPlaylist(music As String, Optional captionOrder As Integer = 0)
         Forms.F_main.Show()
         Forms.F_plists.Show()
-        Reply(Choose(0), PickFolder(music), Ok)
+        Reply(Choose(captionOrder), PickFolder(music), Ok)
         Forms.F_plists.B_add.PerformClick()
         Forms.F_plists.B_select.PerformClick()
         Forms.F_plists.B_exit.PerformClick()

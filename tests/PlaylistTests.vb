@@ -112,12 +112,7 @@ Public Class PlaylistTests
     Sub StateComesBackOnTheNextStart()
         Dim music = Library("state")
         Run(Sub()
-                Forms.F_main.Show()
-                Forms.F_plists.Show()
-                Reply(Choose(0), PickFolder(music), Ok)
-                Forms.F_plists.B_add.PerformClick()
-                Forms.F_plists.B_select.PerformClick()
-                Forms.F_plists.B_exit.PerformClick()
+                LoadPlaylist(music)
                 Dim main = Forms.F_main
                 main.DGV_plist.Sort(main.DGV_plist.Columns(3), ComponentModel.ListSortDirection.Descending)
                 main.DGV_plist.Item(0, 1).Value = "★"
