@@ -908,6 +908,11 @@ Public Class F_main
         If B_play.Tag = 1 Then M_wasapi.M_vol()
     End Sub
 
+    Private Sub ToolStrip1_MouseEnter(sender As Object, e As EventArgs) Handles ToolStrip1.MouseEnter
+        ' Mono sends the wheel to the focused control, so the toolbar takes the focus under the mouse.
+        ToolStrip1.Focus()
+    End Sub
+
     Private Sub L_vol_Click(sender As Object, e As EventArgs) Handles L_vol.Click
         ' Clicking toggles mute. vol_back keeps the last level that was not zero, and starts at
         ' 50.
