@@ -13,10 +13,6 @@ Public Class ArtTests
         Return Folder & "/" & name
     End Function
 
-    Private Shared Function RowOf(title As String) As Integer
-        Return Forms.F_main.DGV_plist.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(3).Value.ToString = title).Index
-    End Function
-
     ''' <summary>Serves a.jpg (800×600) and b.png (640×480) on 127.0.0.1, until disposed.</summary>
     Private Shared Function Serve() As HttpListener
         Dim dir = Folder & "/www"

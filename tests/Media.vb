@@ -38,4 +38,9 @@ Friend Module Media
         Forms.F_plists.B_select.PerformClick()
         Forms.F_plists.B_exit.PerformClick()
     End Sub
+
+    ''' <summary>The main window's grid row of the track with this title.</summary>
+    Function RowOf(title As String) As Integer
+        Return Forms.F_main.DGV_plist.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells(3).Value.ToString = title).Index
+    End Function
 End Module
