@@ -4,6 +4,11 @@ Imports NAudio.Wave
 Friend Module Media
     Friend ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "lf_music")
 
+    ' Each run starts from an empty music folder.
+    Sub New()
+        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+    End Sub
+
     Function MakeFlac(name As String, Optional channels As Integer = 2, Optional ms As Integer = 1000, Optional bits As Integer = 16,
                       Optional rate As Integer = 44100, Optional tags() As String = Nothing) As String
         Dim flac As String = Path.Combine(Folder, name)
