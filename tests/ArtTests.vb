@@ -112,11 +112,13 @@ Public Class ArtTests
                     PasteArt(RowOf("C"))
                     Assert.Equal("アルバムアートを差し替えますか？", Messages.Last())
                     Assert.Equal(before, File.ReadAllBytes(art))
+                    PasteArt(RowOf("B"))
+                    Assert.Equal(New Size(400, 400), Image.FromFile(music & "/folder/_lf_aa.jpg").Size)
                     Call New Bitmap(50, 50).Save(music & "/c.png", Imaging.ImageFormat.Png)
                     SetClipboard(music & "/c.png", "image/png")
                     Reply(Ok)
-                    PasteArt(RowOf("B"))
-                    Assert.Equal(New Size(400, 400), Image.FromFile(music & "/folder/_lf_aa.jpg").Size)
+                    PasteArt(RowOf("A"))
+                    Assert.Equal(New Size(400, 400), Image.FromFile(music & "/both/_lf_aa.jpg").Size)
                 End Sub)
         End Using
     End Sub
