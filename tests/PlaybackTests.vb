@@ -223,6 +223,11 @@ Public Class PlaybackTests
                 Main.B_exmode.PerformClick()
                 Assert.StartsWith("排他モードで再生します。", Messages.Last())
                 Assert.Equal(1, Main.B_exmode.Tag)
+                ' The next play opens the device in exclusive mode, and the button waits while it plays.
+                Main.B_play.PerformClick()
+                Assert.Equal("t1", Playing())
+                Assert.False(Main.B_exmode.Enabled)
+                Main.B_play.PerformClick()
                 Main.B_exmode.PerformClick()
                 Assert.Equal(0, Main.B_exmode.Tag)
                 Reply(Ok)
