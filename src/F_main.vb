@@ -24,7 +24,11 @@ Public Class F_main
         'アプリケーションが開いた時の処理
         Dim p As System.Diagnostics.Process
         p = System.Diagnostics.Process.GetCurrentProcess
-        p.PriorityClass = System.Diagnostics.ProcessPriorityClass.High
+        ' Under Linux only root may raise the priority; others play at the normal one.
+        Try
+            p.PriorityClass = System.Diagnostics.ProcessPriorityClass.High
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
         B_play.Tag = 0
         B_play.Image = My.Resources.rs_PLAY
         L_song.Visible = False
