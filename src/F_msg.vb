@@ -9,7 +9,7 @@ Public Class F_msg
         End If
         Me.Close()
     End Sub
-    Private Sub B_0_Click(sender As Object, e As EventArgs) Handles B_0.Click, B_0.Click
+    Private Sub B_0_Click(sender As Object, e As EventArgs) Handles B_0.Click
         F_main.Msg_result = 0
         Me.Close()
     End Sub

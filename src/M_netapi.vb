@@ -119,7 +119,7 @@ Module M_netapi
             For v = 0 To EntriesRead - 1 Step +1
                 ' Entry v starts SizeOfSi101 * v bytes after the buffer start; e.g. with a 24-byte
                 ' stride, entry 2 begins at offset 48.
-                si101 = CType(Runtime.InteropServices.Marshal.PtrToStructure(New IntPtr(ServerBufferP.ToInt32() + (SizeOfSi101 * v)), GetType(SERVER_INFO_101)), SERVER_INFO_101)
+                si101 = CType(Runtime.InteropServices.Marshal.PtrToStructure(New IntPtr(ServerBufferP.ToInt64() + (SizeOfSi101 * v)), GetType(SERVER_INFO_101)), SERVER_INFO_101)
                 ' net コンピュータを配列に登録する
                 aryList.Add(si101)
             Next v
@@ -279,7 +279,7 @@ Module M_netapi
                 Dim incr As Integer = Runtime.InteropServices.Marshal.SizeOf(s1Type)
                 Dim i As Integer = 0
                 ' Entry i starts at the buffer address plus i * incr.
-                Dim v As Integer = lngBufPtr.ToInt32
+                Dim v As Long = lngBufPtr.ToInt64
 
                 'Loop through
                 Do While (i < EntriesRead)

@@ -22,7 +22,7 @@ Module M_wasapi
                 player = New NAudio.Wave.WasapiOut(NAudio.CoreAudioApi.AudioClientShareMode.Shared, 300)
             Catch ex As Exception
                 If ex.HResult = &H80070490 Then Return 6
-                player.Dispose()
+                If player IsNot Nothing Then player.Dispose()
                 Return 7
             End Try
         Else
@@ -30,7 +30,7 @@ Module M_wasapi
                 player = New NAudio.Wave.WasapiOut(NAudio.CoreAudioApi.AudioClientShareMode.Exclusive, 300)
 
             Catch ex As Exception
-                player.Dispose()
+                If player IsNot Nothing Then player.Dispose()
                 Return 2
             End Try
         End If
