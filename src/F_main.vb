@@ -422,9 +422,10 @@ Public Class F_main
         Else
             If B_play.Tag = 1 Then
                 ' Without repeat, only an automatic advance at the end of the list stops playback.
-                ' A Next click (B_next.Tag = 1) at the last star leaves the current track playing.
-                ' play_start resets the flag.
+                ' A Next click (B_next.Tag = 1) at the last star leaves the current track playing,
+                ' and the flag is reset so that the end of that track stops playback.
                 If B_next.Tag = 0 Then play_stop(False)
+                B_next.Tag = 0
             End If
         End If
     End Sub

@@ -91,6 +91,10 @@ Public Class PlaybackTests
                 ' A Next click at the last star, without repeat, leaves the track playing.
                 Main.B_next.PerformClick()
                 Assert.Equal("t4", Playing())
+                ' and the end of that track stops playback.
+                WaitFor(Function() Playing() = "", 3)
+                Assert.Equal(0, Main.B_play.Tag)
+                DoubleClick(3, RowOf("t4"))
                 Main.B_back.PerformClick()
                 Assert.Equal("t2", Playing())
                 Main.B_back.PerformClick()
