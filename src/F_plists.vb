@@ -53,6 +53,7 @@ Public Class F_plists
         Dim music_fld As String = Application.StartupPath
         If music_fld.Substring(music_fld.Length - 1, 1) <> "\" Then music_fld &= "\"
         Dim csvName As String = "telop.csv"
+        Try
         If Dir(music_fld & csvName) <> "" Then
             ' The Jet text driver treats the folder as the database and the file as a table.
             ' HDR=Yes takes column names from the first line, so telop.csv must have the アルバム, ＃,
@@ -71,7 +72,6 @@ Public Class F_plists
                 credit_info = 1
             End If
         End If
-        Try
             Dim ds As New DataSet("DS_PLAYLIST")
             Dim dt As New DataTable
             dt = ds.Tables.Add("PLAYLIST")
@@ -175,6 +175,8 @@ Public Class F_plists
             Else
                 F_main.msgform("プレイリストが作成できませんでした。（" & ex.ToString & "）", 0, 210)
             End If
+            ' The caller adds no row for a playlist that was not written.
+            cnt = 0
         End Try
         Return cnt
     End Function
@@ -271,9 +273,8 @@ Public Class F_plists
     End Sub
     Private Sub save_pls()
         Dim p As String = Application.StartupPath & "\pls.xml"
-        ' Tests the main form's grid, not this one. When that grid is empty, pls.xml is not
-        ' rewritten.
-        If F_main.DGV_plist.RowCount <> 0 Then
+        ' When the list is empty, as after a reset, pls.xml is not rewritten.
+        If DGV_pls.RowCount <> 0 Then
             DataSet1.WriteXml(p)
         End If
     End Sub

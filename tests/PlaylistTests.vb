@@ -65,12 +65,23 @@ Public Class PlaylistTests
                 Forms.F_plists.B_add.PerformClick()
                 Assert.StartsWith("テロップ情報ファイル（telop.csv）が見つかりません。", Messages(2))
                 Assert.Equal(1, Forms.F_plists.DGV_pls.RowCount)
+                ' Added while the main window's list is empty, it is still there the next time.
+                Forms.F_plists.B_exit.PerformClick()
+                Forms.F_plists = Nothing
+                Forms.F_plists.Show()
+                Assert.Equal(1, Forms.F_plists.DGV_pls.RowCount)
                 Assert.All(Captions(1).Values, Sub(c) Assert.Equal("", c))
                 Reply(Choose(0), PickFolder(Folder & "/empty"), Ok)
                 Forms.F_plists.B_add.PerformClick()
                 Assert.Equal("FLACファイルが見つかりません。", Messages.Last())
                 Assert.Equal(1, Forms.F_plists.DGV_pls.RowCount)
                 Assert.False(File.Exists(Path.Combine(Application.StartupPath, "pl2.csv")))
+                ' A caption file that cannot be read is told of, and adds no playlist.
+                File.WriteAllText(Path.Combine(Application.StartupPath, "telop.csv"), "")
+                Reply(Choose(1), PickFolder(music), Ok, Ok)
+                Forms.F_plists.B_add.PerformClick()
+                Assert.Equal("プレイリストが作成できませんでした。" & vbCrLf & "telop.csvの内容を確認してください。", Messages(Messages.Count - 2))
+                Assert.Equal(1, Forms.F_plists.DGV_pls.RowCount)
             End Sub)
     End Sub
 
