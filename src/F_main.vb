@@ -631,7 +631,10 @@ Public Class F_main
         ' The sort code is 0 for no sort, the column index when ascending, and the column index
         ' plus 10 when descending. For example, column 5 descending is stored as 15 and read back
         ' as 15 Mod 10 = 5.
-        If DGV_plist.SortedColumn Is Nothing Then
+        If dt.DefaultView.Sort = "アルバム,＃ ASC" Then
+            ' The album header's two-key sort names no sorted column, so it is saved as column 6.
+            biary = System.BitConverter.GetBytes(6)
+        ElseIf DGV_plist.SortedColumn Is Nothing Then
             biary = System.BitConverter.GetBytes(0)
         Else
             If DGV_plist.SortOrder = SortOrder.Ascending Then
@@ -678,15 +681,19 @@ Public Class F_main
             ' The sort is applied again before the current row and the stars are restored. The
             ' saved row indices were taken in the sorted display order, so they only match after
             ' this.
+            ' When the playlist file is gone, the grid stays empty and only the mode and volume
+            ' come back.
             Dim ss As Integer = System.BitConverter.ToInt32(biary, 4)
-            If ss <> 0 Then
-                If ss > 10 Then
+            If ss <> 0 And DGV_plist.RowCount <> 0 Then
+                If ss >= 10 Then
                     DGV_plist.Sort(DGV_plist.Columns(ss Mod 10), System.ComponentModel.ListSortDirection.Descending)
+                ElseIf ss = 6 Then
+                    dt.DefaultView.Sort = "アルバム,＃ ASC"
                 Else
                     DGV_plist.Sort(DGV_plist.Columns(ss Mod 10), System.ComponentModel.ListSortDirection.Ascending)
                 End If
             End If
-            DGV_plist.CurrentCell = DGV_plist.Item(0, System.BitConverter.ToInt32(biary, 8))
+            If DGV_plist.RowCount <> 0 Then DGV_plist.CurrentCell = DGV_plist.Item(0, System.BitConverter.ToInt32(biary, 8))
             B_exmode.Tag = System.BitConverter.ToInt32(biary, 12)
             If B_exmode.Tag = 1 Then
                 B_exmode.ForeColor = Color.MidnightBlue
@@ -694,7 +701,7 @@ Public Class F_main
             End If
             L_vol.Text = System.BitConverter.ToInt32(biary, 16)
             For idx = 20 To biary.Length - 1 Step 4
-                DGV_plist.Item(0, System.BitConverter.ToInt32(biary, idx)).Value = "★"
+                If DGV_plist.RowCount <> 0 Then DGV_plist.Item(0, System.BitConverter.ToInt32(biary, idx)).Value = "★"
             Next
         End If
     End Sub

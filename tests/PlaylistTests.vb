@@ -142,6 +142,26 @@ Public Class PlaylistTests
                 Assert.Equal("Ten", main.DGV_plist.CurrentRow.Cells(3).Value)
                 Assert.Equal(1, main.B_exmode.Tag)
                 Assert.Equal("0", main.L_vol.Text)
+
+                ' The album header's order, by album then track number, comes back with its stars.
+                Raise(main.DGV_plist, "OnColumnHeaderMouseClick", New DataGridViewCellMouseEventArgs(6, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                Dim order = {"One", "Two", "Three", "Ten", "NoNum"}
+                Assert.Equal(order, main.DGV_plist.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(3).Value))
+                main.Close()
+                main = Forms.F_main
+                main.Show()
+                Assert.Equal(order, main.DGV_plist.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(3).Value))
+                Assert.Equal({"One", "Three"}, main.DGV_plist.Rows.Cast(Of DataGridViewRow).Where(Function(r) r.Cells(0).Value.ToString = "★").Select(Function(r) r.Cells(3).Value))
+
+                ' Without its playlist file, the program starts with an empty list and says so.
+                main.Close()
+                File.Delete(Path.Combine(Application.StartupPath, "pl1.csv"))
+                Reply(Ok)
+                main = Forms.F_main
+                main.Show()
+                Assert.StartsWith("プレイリストが見つかりません。", Messages.Last())
+                Assert.Equal(0, main.DGV_plist.RowCount)
+                Assert.Equal("0", main.L_vol.Text)
             End Sub)
     End Sub
 End Class
