@@ -303,6 +303,8 @@ Public Class F_main
         ' _lf_aa.jpg in the track's folder is used first, then Folder.jpg. The Hidden attribute is
         ' passed so that a hidden Folder.jpg is also found.
         ' GDI+ is given the full path, in which the backslashes are folded where "/" separates.
+        ' The art shown before is released, so that its file is not held open.
+        If PB_art.Image IsNot Nothing Then PB_art.Image.Dispose()
         If Dir(dirs & aafn) <> "" Then
             PB_art.Image = Image.FromFile(Path.GetFullPath(dirs & "\" & "_lf_aa.jpg"))
         Else
@@ -528,6 +530,7 @@ Public Class F_main
             ' Image.FromFile keeps the file locked until the image is disposed. The shown art is
             ' released before the same path is written again.
             If PB_art.Image IsNot Nothing Then PB_art.Image.Dispose()
+            PB_art.Image = Nothing
             If clipb_flg = 1 Then
                 Dim url As String = CStr(data.GetData(DataFormats.Text))
                 M_resize.resize(url, dirs)
@@ -947,9 +950,9 @@ Public Class F_main
     End Sub
 
     Private Sub DGV_plist_DragEnter(sender As Object, e As DragEventArgs) Handles DGV_plist.DragEnter
-        ' Drops on the list are accepted only in list mode while stopped. Drops on the art box are
-        ' accepted only in info mode while stopped.
-        If B_info.Tag = 0 And B_play.Tag = 0 Then
+        ' Drops on the list are accepted only in the track list while stopped. Drops on the art box
+        ' are accepted only in info mode while stopped.
+        If B_info.Tag = 0 And B_play.Tag = 0 And DGV_plist.Tag = 0 Then
             If e.Data.GetDataPresent(GetType(String)) = True Then
                 Dim txt As String
                 txt = CStr(e.Data.GetData(GetType(String)))
@@ -976,6 +979,7 @@ Public Class F_main
             If msgform("アルバムアートを差し替えますか？", 1, 160) = 0 Then Exit Sub
         End If
         If PB_art.Image IsNot Nothing Then PB_art.Image.Dispose()
+        PB_art.Image = Nothing
         M_resize.resize(txt, dirs)
         PB_art.Image = Image.FromFile(Path.GetFullPath(dirs))
     End Sub
@@ -1001,6 +1005,7 @@ Public Class F_main
             If msgform("アルバムアートを差し替えますか？", 1, 160) = 0 Then Exit Sub
         End If
         If PB_art.Image IsNot Nothing Then PB_art.Image.Dispose()
+        PB_art.Image = Nothing
         M_resize.resize(txt, dirs)
         PB_art.Image = Image.FromFile(Path.GetFullPath(dirs))
     End Sub

@@ -5,7 +5,6 @@ Module M_resize
             Dim wc As New System.Net.WebClient
             Dim stm As System.IO.Stream = wc.OpenRead(url)
             Dim img As Bitmap = New System.Drawing.Bitmap(stm) ' Image作成
-            stm.Close()
             ' Output is always 400×400 and the source is stretched to fill it without keeping its
             ' aspect ratio; e.g. an 800×600 image is scaled by 0.5 across and about 0.67 down.
             Dim ow As Integer = 400  '横最大
@@ -17,6 +16,12 @@ Module M_resize
             'Imageオブジェクトに描画する
             g.DrawImage(img, 0, 0, ow, oh)
             canvas.Save(IO.Path.GetFullPath(artpath), System.Drawing.Imaging.ImageFormat.Jpeg)
+            g.Dispose()
+            canvas.Dispose()
+            img.Dispose()
+            ' GDI+ reads a bitmap from its stream while the bitmap lives, so the stream closes last.
+            stm.Close()
+            wc.Dispose()
         Catch ex As Exception
             ' Any download, decode or save failure only shows a message; no exception reaches the
             ' caller.
@@ -37,6 +42,8 @@ Module M_resize
             'Imageオブジェクトに描画する
             g.DrawImage(img, 0, 0, ow, oh)
             canvas.Save(IO.Path.GetFullPath(artpath), System.Drawing.Imaging.ImageFormat.Jpeg)
+            g.Dispose()
+            canvas.Dispose()
         Catch ex As Exception
             F_main.msgform("アルバムアートの取得、保存に失敗しました。(resizei)", 0, 150)
         End Try

@@ -76,9 +76,12 @@ Public Class ArtTests
                     Assert.Equal(c.Item3, main.L_album.Text)
                     Assert.Equal(c.Item2, main.PB_art.Image.Width)
                 Next
+                Dim shown = main.PB_art.Image
                 main.DGV_plist.CurrentCell = main.DGV_plist.Item(3, RowOf("C"))
                 Application.DoEvents()
                 Assert.Null(main.PB_art.Image)
+                ' The art shown before is released.
+                Assert.Throws(Of ArgumentException)(Function() shown.Width)
 
                 main.DGV_plist.Item(0, RowOf("Hi")).Value = "★"
                 main.DGV_plist.CurrentCell = main.DGV_plist.Item(3, RowOf("Hi"))
@@ -101,6 +104,15 @@ Public Class ArtTests
                     LoadPlaylist(music)
                     Dim main = Forms.F_main
                     Dim art = music & "/none/_lf_aa.jpg"
+                    ' A download that fails is told of, and the art view still opens.
+                    main.DGV_plist.CurrentCell = main.DGV_plist.Item(3, RowOf("B"))
+                    SetClipboard("http://127.0.0.1:8731/gone.jpg")
+                    Reply(Ok, Ok)
+                    PasteArt(RowOf("B"))
+                    Assert.Equal("アルバムアートの取得、貼り付けに失敗しました。(Item9)", Messages.Last())
+                    main.B_info.PerformClick()
+                    Application.DoEvents()
+                    main.B_info.PerformClick()
                     SetClipboard("http://127.0.0.1:8731/a.jpg")
                     PasteArt(RowOf("C"))
                     Assert.Equal(New Size(400, 400), Image.FromStream(New MemoryStream(File.ReadAllBytes(art))).Size)
