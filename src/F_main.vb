@@ -12,6 +12,8 @@ Public Class F_main
     Const TV_Height = 640
     Const ver_info = "ListenFLAC Ver.1.015"
     Const aafn = "_lf_aa.jpg"
+    ' The album header's order, which save_sts recognises and read_sts applies again.
+    Const album_sort = "アルバム,＃ ASC"
     Public plno As Integer
     Public Msg_result As Integer
     Public telop_sts As Boolean = False
@@ -181,7 +183,7 @@ Public Class F_main
         ' Clicking the album, track-number or column 8 header always orders the view by album and
         ' then by track number.
         If e.ColumnIndex = 6 Or e.ColumnIndex = 7 Or e.ColumnIndex = 8 Then
-            dvx.Sort = "アルバム,＃ ASC"
+            dvx.Sort = album_sort
         End If
     End Sub
 
@@ -634,7 +636,7 @@ Public Class F_main
         ' The sort code is 0 for no sort, the column index when ascending, and the column index
         ' plus 10 when descending. For example, column 5 descending is stored as 15 and read back
         ' as 15 Mod 10 = 5.
-        If dt.DefaultView.Sort = "アルバム,＃ ASC" Then
+        If dt.DefaultView.Sort = album_sort Then
             ' The album header's two-key sort names no sorted column, so it is saved as column 6.
             biary = System.BitConverter.GetBytes(6)
         ElseIf DGV_plist.SortedColumn Is Nothing Then
@@ -691,7 +693,7 @@ Public Class F_main
                 If ss >= 10 Then
                     DGV_plist.Sort(DGV_plist.Columns(ss Mod 10), System.ComponentModel.ListSortDirection.Descending)
                 ElseIf ss = 6 Then
-                    dt.DefaultView.Sort = "アルバム,＃ ASC"
+                    dt.DefaultView.Sort = album_sort
                 Else
                     DGV_plist.Sort(DGV_plist.Columns(ss Mod 10), System.ComponentModel.ListSortDirection.Ascending)
                 End If
