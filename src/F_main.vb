@@ -308,7 +308,7 @@ Public Class F_main
         ' The art shown before is released, so that its file is not held open.
         If PB_art.Image IsNot Nothing Then PB_art.Image.Dispose()
         If Dir(dirs & aafn) <> "" Then
-            PB_art.Image = Image.FromFile(Path.GetFullPath(dirs & "\" & "_lf_aa.jpg"))
+            PB_art.Image = Image.FromFile(Path.GetFullPath(dirs & "\" & aafn))
         Else
             If Dir(dirs & "\Folder.jpg", FileAttribute.Hidden) <> "" Then
                 PB_art.Image = Image.FromFile(Path.GetFullPath(dirs & "\" & "Folder.jpg"))
@@ -819,14 +819,13 @@ Public Class F_main
     End Sub
 
     Public Sub set_plist(ByVal rcnt As Integer)
-        Dim ifn As String = "telop.csv"
         Dim dirs As String = Application.StartupPath
         If Not dirs.Substring(dirs.Length - 1, 1) = "\" Then dirs = dirs & "\"
         ' The playlist is the file pl<n>.csv in the startup folder. It is read through the Jet
         ' text driver, and its first line is taken as headers. plno is updated only when loading
         ' succeeds.
         Dim fns As String = "pl" & rcnt & ".csv"
-        If Dir(dirs & fns) <> "" And Dir(dirs & fns) <> "" Then
+        If Dir(dirs & fns) <> "" Then
             Dim provider As String
             provider = "Provider=Microsoft.Jet.OLEDB.4.0;" & _
              "Data Source=" & dirs & ";Extended Properties=""text;HDR=Yes;FMT=Delimited"""
