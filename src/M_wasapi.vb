@@ -35,7 +35,7 @@ Module M_wasapi
             End Try
         End If
         Try
-            reader = New MediaFoundationReader((fn))
+            reader = New MediaFoundationReader(fn)
             vstream = New WaveChannel32(reader)
             ' Without padding, reads end at the file's end, so playback reaches Stopped and
             ' wait_play can return.
@@ -128,8 +128,8 @@ Module M_wasapi
     Sub wait_play()
 
         Try
-            ' PlaybackState 0 is Stopped. DoEvents keeps the form responsive while waiting.
-            Do Until player.PlaybackState = 0
+            ' DoEvents keeps the form responsive while waiting.
+            Do Until player.PlaybackState = PlaybackState.Stopped
 
                 Threading.Thread.Sleep(20)
                 Application.DoEvents()
