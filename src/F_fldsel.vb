@@ -1,5 +1,5 @@
 Public Class F_fldsel
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub F_fldsel_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'ドライブ情報を読み込んでTreeViewに表示する
         F_plists.select_fld = ""
 
@@ -49,7 +49,7 @@ Public Class F_fldsel
     ''' Children are cleared and re-read on every selection, so clicking a node again rebuilds its
     ''' list rather than duplicating it.
     ''' </summary>
-    Private Sub TreeView1_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles TRV_folder.AfterSelect
+    Private Sub TRV_folder_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles TRV_folder.AfterSelect
         'TreeNodeがクリックされた時に実行されます
         If e.Node.Text.Substring(0, 1) = "\" Then
             'マシン名は指定しない
