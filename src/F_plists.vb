@@ -73,8 +73,7 @@ Public Class F_plists
             End If
         End If
             Dim ds As New DataSet("DS_PLAYLIST")
-            Dim dt As New DataTable
-            dt = ds.Tables.Add("PLAYLIST")
+            Dim dt As DataTable = ds.Tables.Add("PLAYLIST")
             dt.Columns.Add("S1", Type.GetType("System.String"))
             dt.Columns.Add("S2", Type.GetType("System.String"))
             dt.Columns.Add("S3", Type.GetType("System.String"))

@@ -116,7 +116,7 @@ Module M_netapi
         ' ネットワーク上のコンピュータが取得できたかを調べる
         If ((result = ERROR_SUCCESS) And (result <> ERROR_MORE_DATA)) Then
             ' ネットワーク上のコンピュータがある場合
-            For v = 0 To EntriesRead - 1 Step +1
+            For v = 0 To EntriesRead - 1
                 ' Entry v starts SizeOfSi101 * v bytes after the buffer start; e.g. with a 24-byte
                 ' stride, entry 2 begins at offset 48.
                 si101 = CType(Runtime.InteropServices.Marshal.PtrToStructure(New IntPtr(ServerBufferP.ToInt64() + (SizeOfSi101 * v)), GetType(SERVER_INFO_101)), SERVER_INFO_101)
