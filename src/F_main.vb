@@ -844,8 +844,8 @@ Public Class F_main
             ' dt1 and dt2 are distinct pairs taken from the loaded tracks, so duplicate albums or
             ' artists collapse into one row. Their column 1 holds the name that the handlers match
             ' against.
-            dt1 = dtv1_x.ToTable("CompanyNumber", True, "S2", "アルバム")
-            dt2 = dtv1_x.ToTable("CompanyNumber", True, "S3", "アーティスト")
+            dt1 = dtv1_x.ToTable("ALBUMLIST", True, "S2", "アルバム")
+            dt2 = dtv1_x.ToTable("ARTISTLIST", True, "S3", "アーティスト")
             DGV_plist.CurrentCell = DGV_plist.Item(0, 0)
             set_telop()
         Else
